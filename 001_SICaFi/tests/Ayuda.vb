@@ -1,0 +1,70 @@
+Imports System.Reflection
+Imports System.Runtime.ExceptionServices
+Imports System.Threading
+
+''' <summary>
+''' What the tests share: each test drives the real forms on a thread of its own (so it gets fresh
+''' default form instances), clicks their controls, answers the message boxes they raise, and signs
+''' in as the program does.
+''' </summary>
+Module Ayuda
+    Function Forms() As Global.SICaFi.My.MyProject.MyForms
+        Return Global.SICaFi.My.MyProject.Forms
+    End Function
+
+    Sub EnUi(prueba As Action)
+        Dim fallo As ExceptionDispatchInfo = Nothing
+        Dim hilo As New Thread(Sub()
+                                   Try
+                                       prueba()
+                                   Catch ex As Exception
+                                       fallo = ExceptionDispatchInfo.Capture(ex)
+                                   Finally
+                                       For Each abierta As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                           abierta.Dispose()
+                                       Next
+                                   End Try
+                               End Sub)
+        hilo.SetApartmentState(ApartmentState.STA)
+        hilo.Start()
+        hilo.Join()
+        If fallo IsNot Nothing Then fallo.Throw()
+    End Sub
+
+    ''' <summary>A click on a control that has no PerformClick, such as a PictureBox.</summary>
+    Sub Clic(control As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>
+    ''' Runs accion and answers the message box it raises with respuesta. Returns the box's text, or
+    ''' Nothing when no box came up.
+    ''' </summary>
+    Function Responde(accion As Action, Optional respuesta As DialogResult = DialogResult.OK) As String
+        Dim texto As String = Nothing
+        Dim reloj As New Windows.Forms.Timer With {.Interval = 50}
+        AddHandler reloj.Tick, Sub()
+                                   Dim caja As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+                                   If caja Is Nothing Then Return
+                                   texto = CStr(caja.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(caja))
+                                   caja.DialogResult = respuesta
+                               End Sub
+        reloj.Start()
+        accion()
+        reloj.Dispose()
+        Return texto
+    End Function
+
+    Function Entrar() As FrmOpciones
+        Dim acceso As FrmLoginvb = Forms.FrmLoginvb
+        acceso.Show()
+        acceso.TxtUsuario.Text = "ana"
+        acceso.TxtContrasena.Text = "secreta"
+        Assert.Null(Responde(AddressOf acceso.BtnIngresar.PerformClick))
+        Return Forms.FrmOpciones
+    End Function
+
+    Function Columna(grid As DataGridView, nombre As String) As String()
+        Return grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(nombre).Value)).ToArray()
+    End Function
+End Module
