@@ -68,3 +68,35 @@ Module Ayuda
         Return grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(nombre).Value)).ToArray()
     End Function
 End Module
+
+''' <summary>
+''' Starts the report-service stand-in (stubs/) on a free loopback port with the shipped data, and
+''' points WebRequest's default proxy at it, as http_proxy does for the program.
+''' </summary>
+Public Class Servicio
+    Implements IDisposable
+    Public ReadOnly Datos As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "datos")
+    Private ReadOnly proceso As Process
+
+    Public Sub New()
+        Dim libre As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        libre.Start()
+        Dim puerto As Integer = CType(libre.LocalEndpoint, IPEndPoint).Port
+        libre.Stop()
+        Dim programa As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ServicioReportes.exe")
+        proceso = Process.Start(New ProcessStartInfo("mono", $"""{programa}"" {puerto} ""{Datos}""") With {.UseShellExecute = False})
+        WebRequest.DefaultWebProxy = New WebProxy("127.0.0.1", puerto)
+        For intento As Integer = 1 To 100
+            Try
+                Call New WebClient().DownloadString("http://reports.example/AB/result.php?nf=RIESGOS_CLIENTESTOP&num=1")
+                Exit For
+            Catch ex As WebException
+                Thread.Sleep(100)
+            End Try
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        proceso.Kill()
+    End Sub
+End Class

@@ -1,0 +1,63 @@
+Public Class BusquedaTests
+    Implements IClassFixture(Of Servicio)
+    Private ReadOnly servicio As Servicio
+
+    Sub New(servicio As Servicio)
+        Me.servicio = servicio
+    End Sub
+
+    <Fact>
+    Sub DetalleDePagosMuestraSoloLasFilasDelRango()
+        EnUi(Sub()
+                 Entrar().DetalleDePagosToolStripMenuItem.PerformClick()
+                 Dim pantalla As FrmReporteCON = Forms.FrmReporteCON
+                 pantalla.DTPfechai.Value = #2/1/2026#
+                 pantalla.DTPfechafin.Value = #3/31/2026#
+                 Assert.Null(Responde(Sub() Clic(pantalla.BtnBuscar)))
+                 Assert.Equal({"1002", "1004"}, Columna(pantalla.DGVinfoCAJA, "FOLIO_OPERACION"))
+                 Assert.Equal({"1003", "1006"}, Columna(pantalla.DGVinfoBANCO, "FOLIO_OPERACION"))
+             End Sub)
+    End Sub
+
+    <Fact>
+    Sub CarteraMuestraSoloLasFilasDelRango()
+        EnUi(Sub()
+                 Entrar().CARTERAToolStripMenuItem.PerformClick()
+                 Dim pantalla As FrmReporteCRED = Forms.FrmReporteCRED
+                 pantalla.DTPfechai.Value = #2/20/2026#
+                 pantalla.DTPfechafin.Value = #4/1/2026#
+                 Assert.Null(Responde(AddressOf pantalla.BtnBuscar_.PerformClick))
+                 Assert.Equal({"500101"}, Columna(pantalla.DGVinfoCAJA, "NUMERO_CUENTA"))
+                 Assert.Equal({"500200", "500300"}, Columna(pantalla.DGVinfoBANCO, "NUMERO_CUENTA"))
+             End Sub)
+    End Sub
+
+    <Fact>
+    Sub ClientesTopMuestraTodasLasFilasSeparadas()
+        EnUi(Sub()
+                 Entrar().MovimientosToolStripMenuItem.PerformClick()
+                 Dim pantalla As FrmReporteCRED = Forms.FrmReporteCRED
+                 Assert.Null(Responde(AddressOf pantalla.BtnBuscar_.PerformClick))
+                 Assert.Equal({"9005", "9001"}, Columna(pantalla.DGVinfoCAJA, "NUMERO_CLIENTE"))
+                 Assert.Equal({"9004", "9002"}, Columna(pantalla.DGVinfoBANCO, "NUMERO_CLIENTE"))
+             End Sub)
+    End Sub
+
+    <Fact>
+    Sub UnReporteSinRespuestaAvisaYConservaLasPestanas()
+        Dim archivo As String = Path.Combine(servicio.Datos, "RIESGOS_CLIENTESTOP.csv")
+        EnUi(Sub()
+                 Entrar().MovimientosToolStripMenuItem.PerformClick()
+                 Dim pantalla As FrmReporteCRED = Forms.FrmReporteCRED
+                 Assert.Null(Responde(AddressOf pantalla.BtnBuscar_.PerformClick))
+                 File.Move(archivo, archivo & ".bak")
+                 Try
+                     Assert.Contains("404", Responde(AddressOf pantalla.BtnBuscar_.PerformClick))
+                 Finally
+                     File.Move(archivo & ".bak", archivo)
+                 End Try
+                 Assert.Equal({"9005", "9001"}, Columna(pantalla.DGVinfoCAJA, "NUMERO_CLIENTE"))
+                 Assert.Equal({"9004", "9002"}, Columna(pantalla.DGVinfoBANCO, "NUMERO_CLIENTE"))
+             End Sub)
+    End Sub
+End Class
