@@ -64,6 +64,26 @@ Module Ayuda
         Return Forms.FrmOpciones
     End Function
 
+    ''' <summary>Detalle de Pagos from the menu, searched from 1 February to 31 March 2026.</summary>
+    Function BuscaDetalleDePagos() As FrmReporteCON
+        Entrar().DetalleDePagosToolStripMenuItem.PerformClick()
+        Dim pantalla As FrmReporteCON = Forms.FrmReporteCON
+        pantalla.DTPfechai.Value = #2/1/2026#
+        pantalla.DTPfechafin.Value = #3/31/2026#
+        Assert.Null(Responde(Sub() Clic(pantalla.BtnBuscar)))
+        Return pantalla
+    End Function
+
+    ''' <summary>Cartera from the menu, consulted from 20 February to 1 April 2026.</summary>
+    Function BuscaCartera() As FrmReporteCRED
+        Entrar().CARTERAToolStripMenuItem.PerformClick()
+        Dim pantalla As FrmReporteCRED = Forms.FrmReporteCRED
+        pantalla.DTPfechai.Value = #2/20/2026#
+        pantalla.DTPfechafin.Value = #4/1/2026#
+        Assert.Null(Responde(AddressOf pantalla.BtnBuscar_.PerformClick))
+        Return pantalla
+    End Function
+
     Function Columna(grid As DataGridView, nombre As String) As String()
         Return grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(nombre).Value)).ToArray()
     End Function

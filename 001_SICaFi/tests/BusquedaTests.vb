@@ -9,11 +9,7 @@ Public Class BusquedaTests
     <Fact>
     Sub DetalleDePagosMuestraSoloLasFilasDelRango()
         EnUi(Sub()
-                 Entrar().DetalleDePagosToolStripMenuItem.PerformClick()
-                 Dim pantalla As FrmReporteCON = Forms.FrmReporteCON
-                 pantalla.DTPfechai.Value = #2/1/2026#
-                 pantalla.DTPfechafin.Value = #3/31/2026#
-                 Assert.Null(Responde(Sub() Clic(pantalla.BtnBuscar)))
+                 Dim pantalla As FrmReporteCON = BuscaDetalleDePagos()
                  Assert.Equal({"1002", "1004"}, Columna(pantalla.DGVinfoCAJA, "FOLIO_OPERACION"))
                  Assert.Equal({"1003", "1006"}, Columna(pantalla.DGVinfoBANCO, "FOLIO_OPERACION"))
              End Sub)
@@ -22,11 +18,7 @@ Public Class BusquedaTests
     <Fact>
     Sub CarteraMuestraSoloLasFilasDelRango()
         EnUi(Sub()
-                 Entrar().CARTERAToolStripMenuItem.PerformClick()
-                 Dim pantalla As FrmReporteCRED = Forms.FrmReporteCRED
-                 pantalla.DTPfechai.Value = #2/20/2026#
-                 pantalla.DTPfechafin.Value = #4/1/2026#
-                 Assert.Null(Responde(AddressOf pantalla.BtnBuscar_.PerformClick))
+                 Dim pantalla As FrmReporteCRED = BuscaCartera()
                  Assert.Equal({"500101"}, Columna(pantalla.DGVinfoCAJA, "NUMERO_CUENTA"))
                  Assert.Equal({"500200", "500300"}, Columna(pantalla.DGVinfoBANCO, "NUMERO_CUENTA"))
              End Sub)
@@ -35,9 +27,7 @@ Public Class BusquedaTests
     <Fact>
     Sub ClientesTopMuestraTodasLasFilasSeparadas()
         EnUi(Sub()
-                 Entrar().MovimientosToolStripMenuItem.PerformClick()
-                 Dim pantalla As FrmReporteCRED = Forms.FrmReporteCRED
-                 Assert.Null(Responde(AddressOf pantalla.BtnBuscar_.PerformClick))
+                 Dim pantalla As FrmReporteCRED = BuscaClientesTop()
                  Assert.Equal({"9005", "9001"}, Columna(pantalla.DGVinfoCAJA, "NUMERO_CLIENTE"))
                  Assert.Equal({"9004", "9002"}, Columna(pantalla.DGVinfoBANCO, "NUMERO_CLIENTE"))
              End Sub)
@@ -47,9 +37,7 @@ Public Class BusquedaTests
     Sub UnReporteSinRespuestaAvisaYConservaLasPestanas()
         Dim archivo As String = Path.Combine(servicio.Datos, "RIESGOS_CLIENTESTOP.csv")
         EnUi(Sub()
-                 Entrar().MovimientosToolStripMenuItem.PerformClick()
-                 Dim pantalla As FrmReporteCRED = Forms.FrmReporteCRED
-                 Assert.Null(Responde(AddressOf pantalla.BtnBuscar_.PerformClick))
+                 Dim pantalla As FrmReporteCRED = BuscaClientesTop()
                  File.Move(archivo, archivo & ".bak")
                  Try
                      Assert.Contains("404", Responde(AddressOf pantalla.BtnBuscar_.PerformClick))
@@ -60,4 +48,12 @@ Public Class BusquedaTests
                  Assert.Equal({"9004", "9002"}, Columna(pantalla.DGVinfoBANCO, "NUMERO_CLIENTE"))
              End Sub)
     End Sub
+
+    ''' <summary>Clientes TOP, an undated report, from the menu.</summary>
+    Private Function BuscaClientesTop() As FrmReporteCRED
+        Entrar().MovimientosToolStripMenuItem.PerformClick()
+        Dim pantalla As FrmReporteCRED = Forms.FrmReporteCRED
+        Assert.Null(Responde(AddressOf pantalla.BtnBuscar_.PerformClick))
+        Return pantalla
+    End Function
 End Class

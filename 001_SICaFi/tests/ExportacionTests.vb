@@ -4,11 +4,7 @@ Public Class ExportacionTests
     <Fact>
     Sub DetalleDePagosSeExportaConAmbasPestanas()
         EnUi(Sub()
-                 Entrar().DetalleDePagosToolStripMenuItem.PerformClick()
-                 Dim pantalla As FrmReporteCON = Forms.FrmReporteCON
-                 pantalla.DTPfechai.Value = #1/1/2026#
-                 pantalla.DTPfechafin.Value = #6/30/2026#
-                 Assert.Null(Responde(Sub() Clic(pantalla.BtnBuscar)))
+                 Dim pantalla As FrmReporteCON = BuscaDetalleDePagos()
                  Assert.Equal("Se exporto correctamente, abrir el archivo?", Responde(Sub() Clic(pantalla.BtnExportar), DialogResult.No))
                  CompruebaLibro(pantalla.LblTitulo.Text, pantalla.DGVinfoCAJA, pantalla.DGVinfoBANCO)
              End Sub)
@@ -17,11 +13,7 @@ Public Class ExportacionTests
     <Fact>
     Sub CarteraSeExportaConAmbasPestanas()
         EnUi(Sub()
-                 Entrar().CARTERAToolStripMenuItem.PerformClick()
-                 Dim pantalla As FrmReporteCRED = Forms.FrmReporteCRED
-                 pantalla.DTPfechai.Value = #1/1/2026#
-                 pantalla.DTPfechafin.Value = #6/30/2026#
-                 Assert.Null(Responde(AddressOf pantalla.BtnBuscar_.PerformClick))
+                 Dim pantalla As FrmReporteCRED = BuscaCartera()
                  Assert.Equal("Se exporto correctamente, abrir el archivo?", Responde(Sub() Clic(pantalla.BtnExportar), DialogResult.No))
                  CompruebaLibro(pantalla.LblTitulo.Text, pantalla.DGVinfoCAJA, pantalla.DGVinfoBANCO)
              End Sub)
