@@ -1,7 +1,3 @@
-Imports System.Reflection
-Imports System.Runtime.ExceptionServices
-Imports System.Threading
-
 ''' <summary>
 ''' What the tests share: each test drives the real forms on a thread of its own (so it gets fresh
 ''' default form instances), clicks their controls, answers the message boxes they raise, and signs
