@@ -300,6 +300,7 @@ Public Class FrmReporteCON
                     ' The first table inferred from the XML is taken as the report. A response
                     ' with no table makes Tables(0) throw, which the catch reports.
                     dsRepo.ReadXml(dataStream)
+                    response.Close()
                     dtcaja = dsRepo.Tables(0).Clone()
                     dtcaja.Clear()
 
@@ -375,6 +376,7 @@ Public Class FrmReporteCON
                     Dim ReadRepo As StreamReader = New StreamReader(response.GetResponseStream)
                     Dim dataStream As Stream = response.GetResponseStream()
                     dsRepo.ReadXml(dataStream)
+                    response.Close()
                     dtcaja = dsRepo.Tables(0).Clone()
                     dtcaja.Clear()
                     dtbanco = dsRepo.Tables(0).Clone()

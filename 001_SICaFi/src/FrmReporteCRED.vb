@@ -543,6 +543,7 @@ Public Class FrmReporteCRED
 					' ReadXml then infers the schema, and inferred columns are strings, hence the
 					' Date conversion below.
 					ds.ReadXml(XmlReader.Create(datastream, New XmlReaderSettings With {.DtdProcessing = DtdProcessing.Prohibit, .XmlResolver = Nothing}))
+					response.Close()
 					' Clone copies only the columns, so both tables start empty with the
 					' downloaded layout.
 					dataTableCAJA = ds.Tables(0).Clone
@@ -617,6 +618,7 @@ Public Class FrmReporteCRED
 					sreader = New StreamReader(response.GetResponseStream)
 					datastream = response.GetResponseStream
 					ds.ReadXml(XmlReader.Create(datastream, New XmlReaderSettings With {.DtdProcessing = DtdProcessing.Prohibit, .XmlResolver = Nothing}))
+					response.Close()
 					dataTableCAJA = ds.Tables(0).Clone
 					dataTableCAJA.Clear()
 					dataTableBANCO = ds.Tables(0).Clone

@@ -49,6 +49,19 @@ Public Class BusquedaTests
              End Sub)
     End Sub
 
+    ''' <summary>Each search closes its response; a leaked one holds a connection, and once the
+    ''' proxy's connections are held the next search times out.</summary>
+    <Fact>
+    Sub LasBusquedasSeguidasNoAgotanLasConexiones()
+        EnUi(Sub()
+                 For vez As Integer = 1 To 4
+                     BuscaDetalleDePagos()
+                     BuscaCartera()
+                     BuscaClientesTop()
+                 Next
+             End Sub)
+    End Sub
+
     ''' <summary>Clientes TOP, an undated report, from the menu.</summary>
     Private Function BuscaClientesTop() As FrmReporteCRED
         Entrar().MovimientosToolStripMenuItem.PerformClick()
