@@ -87,9 +87,9 @@ Public Class FrmReporteCON
                 Qry += "      ,[ID_USUARIO_MODIFICACION]"
                 Qry += "  FROM [CDX_DRAMEVIA_CORE_SRV136].[dbo].[GRAL_TRANSACCIONES_USUARIO_HISTORICO]"
                 ' Format maps "/" to the current culture's date separator, so the literal is not
-                ' always slash-separated. BETWEEN includes both ends, and with no time part the
-                ' end date matches only its midnight on a datetime column.
-                Qry += "  where FECHA_OPERACION between '" & Format(DTPfechai.Value, "yyyy/MM/dd") & "' and '" & Format(DTPfechafin.Value, "yyyy/MM/dd") & "'"
+                ' always slash-separated. BETWEEN includes both ends, and the column is compared
+                ' by its date alone, so the whole end day is kept.
+                Qry += "  where CAST(FECHA_OPERACION AS DATE) between '" & Format(DTPfechai.Value, "yyyy/MM/dd") & "' and '" & Format(DTPfechafin.Value, "yyyy/MM/dd") & "'"
 
             Case 2
                 Qry = " "
@@ -137,7 +137,7 @@ Public Class FrmReporteCON
                 Qry += "      ,[FECHA_MODIFICACION]"
                 Qry += "      ,[ID_USUARIO_MODIFICACION]"
                 Qry += "  FROM [CDX_DRAMEVIA_CORE_SRV144].[dbo].[GRAL_TRANSACCIONES_USUARIO_HISTORICO]"
-                Qry += "  where FECHA_OPERACION between '" & Format(DTPfechai.Value, "yyyy/MM/dd") & "' and '" & Format(DTPfechafin.Value, "yyyy/MM/dd") & "'"
+                Qry += "  where CAST(FECHA_OPERACION AS DATE) between '" & Format(DTPfechai.Value, "yyyy/MM/dd") & "' and '" & Format(DTPfechafin.Value, "yyyy/MM/dd") & "'"
         End Select
 
     End Sub
@@ -163,20 +163,22 @@ Public Class FrmReporteCON
         Cmd.CommandText = SqlQry
 
         cn.Open()
-
-        Dim dTable As DataSet
-        Using cmd2 As New SqlDataAdapter(Cmd)
-            dTable = New DataSet
-            cmd2.Fill(dTable, "Tabla")
-        End Using
-        ' The result goes to the cash grid for database 136 and the bank grid for 144. A copy is
-        ' bound, so the grid does not hold the DataSet's own table.
-        If ambiente = 136 Then
-            Me.DGVinfoCAJA.DataSource = dTable.Tables(0).Copy
-        ElseIf ambiente = 144 Then
-            Me.DGVinfoBANCO.DataSource = dTable.Tables(0).Copy
-        End If
-        cn.Close()
+        Try
+            Dim dTable As DataSet
+            Using cmd2 As New SqlDataAdapter(Cmd)
+                dTable = New DataSet
+                cmd2.Fill(dTable, "Tabla")
+            End Using
+            ' The result goes to the cash grid for database 136 and the bank grid for 144. A copy is
+            ' bound, so the grid does not hold the DataSet's own table.
+            If ambiente = 136 Then
+                Me.DGVinfoCAJA.DataSource = dTable.Tables(0).Copy
+            ElseIf ambiente = 144 Then
+                Me.DGVinfoBANCO.DataSource = dTable.Tables(0).Copy
+            End If
+        Finally
+            cn.Close()
+        End Try
     End Sub
     ''' <summary>
     ''' Same query as ConsulQry without bracketed names. It also writes Qry, not QryPT, so whichever
@@ -230,7 +232,7 @@ Public Class FrmReporteCON
                 Qry += "      ,FECHA_MODIFICACION"
                 Qry += "      ,ID_USUARIO_MODIFICACION"
                 Qry += "  FROM CDX_DRAMEVIA_CORE_SRV136.dbo.GRAL_TRANSACCIONES_USUARIO_HISTORICO"
-                Qry += "  where FECHA_OPERACION between '" & Format(DTPfechai.Value, "yyyy/MM/dd") & "' and '" & Format(DTPfechafin.Value, "yyyy/MM/dd") & "'"
+                Qry += "  where CAST(FECHA_OPERACION AS DATE) between '" & Format(DTPfechai.Value, "yyyy/MM/dd") & "' and '" & Format(DTPfechafin.Value, "yyyy/MM/dd") & "'"
 
             Case 2
                 Qry = " "
@@ -278,7 +280,7 @@ Public Class FrmReporteCON
                 Qry += "      ,FECHA_MODIFICACION"
                 Qry += "      ,ID_USUARIO_MODIFICACION"
                 Qry += "  FROM CDX_DRAMEVIA_CORE_SRV144.dbo.GRAL_TRANSACCIONES_USUARIO_HISTORICO"
-                Qry += "  where FECHA_OPERACION between '" & Format(DTPfechai.Value, "yyyy/MM/dd") & "' and '" & Format(DTPfechafin.Value, "yyyy/MM/dd") & "'"
+                Qry += "  where CAST(FECHA_OPERACION AS DATE) between '" & Format(DTPfechai.Value, "yyyy/MM/dd") & "' and '" & Format(DTPfechafin.Value, "yyyy/MM/dd") & "'"
         End Select
     End Sub
 
@@ -342,12 +344,12 @@ Public Class FrmReporteCON
                         End If
                     Next
 
-                    ' Both bounds are inclusive and carry no time of day, so a row later than
-                    ' midnight on the end day is left out. The month text in "dd MMM yyyy" comes
-                    ' from the current culture and has to be readable by the expression parser.
+                    ' The bounds carry no time of day: the start is inclusive and the end is the
+                    ' midnight after the end day, so that whole day is kept. The month text is
+                    ' written in the invariant culture, the only one the expression parser reads.
                     ' The compared column must be the one retyped to Date, or the comparison
                     ' fails.
-                    Dim drCaja() As DataRow = dtcaja.Select(String.Format("#{0}#<=" & NomColumna & " AND #{1}#>=" & NomColumna & "", DTPfechai.Value.ToString("dd MMM yyyy"), DTPfechafin.Value.ToString("dd MMM yyyy")))
+                    Dim drCaja() As DataRow = dtcaja.Select(String.Format("#{0}#<=" & NomColumna & " AND #{1}#>" & NomColumna & "", DTPfechai.Value.ToString("dd MMM yyyy", CultureInfo.InvariantCulture), DTPfechafin.Value.AddDays(1).ToString("dd MMM yyyy", CultureInfo.InvariantCulture)))
                     Dim dtCajaFil As DataTable = dtcaja.Clone
                     dtCajaFil.Clear()
                     For Each fila As DataRow In drCaja
@@ -356,7 +358,7 @@ Public Class FrmReporteCON
                     ' A copy is bound so the grid does not share rows with the working tables.
                     DGVinfoCAJA.DataSource = dtCajaFil.Copy
 
-                    Dim drBanco() As DataRow = dtbanco.Select(String.Format("#{0}#<=" & NomColumna & " AND #{1}#>=" & NomColumna & "", DTPfechai.Value.ToString("dd MMM yyyy"), DTPfechafin.Value.ToString("dd MMM yyyy")))
+                    Dim drBanco() As DataRow = dtbanco.Select(String.Format("#{0}#<=" & NomColumna & " AND #{1}#>" & NomColumna & "", DTPfechai.Value.ToString("dd MMM yyyy", CultureInfo.InvariantCulture), DTPfechafin.Value.AddDays(1).ToString("dd MMM yyyy", CultureInfo.InvariantCulture)))
                     Dim dtBancoFil As DataTable = New DataTable
                     dtBancoFil = dtbanco.Clone
                     dtBancoFil.Clear()

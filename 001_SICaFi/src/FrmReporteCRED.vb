@@ -51,19 +51,22 @@ Public Class FrmReporteCRED
 		comand = Cnx.CreateCommand
 		comand.CommandText = SqlQry
 		Cnx.Open()
-		Dim ds As DataSet
-		Using cmdA As New SqlDataAdapter(comand)
-			ds = New DataSet
-			cmdA.Fill(ds, "Tabla")
-		End Using
-		' The grid is picked from ambiente, not nAmbiente, so this branch and the one above must
-		' stay in step.
-		If ambiente = 136 Then
-			DGVinfoCAJA.DataSource = (ds.Tables(0).Copy)
-		ElseIf ambiente = 144 Then
-			DGVinfoBANCO.DataSource = (ds.Tables(0).Copy)
-		End If
-		Cnx.Close()
+		Try
+			Dim ds As DataSet
+			Using cmdA As New SqlDataAdapter(comand)
+				ds = New DataSet
+				cmdA.Fill(ds, "Tabla")
+			End Using
+			' The grid is picked from ambiente, not nAmbiente, so this branch and the one above must
+			' stay in step.
+			If ambiente = 136 Then
+				DGVinfoCAJA.DataSource = (ds.Tables(0).Copy)
+			ElseIf ambiente = 144 Then
+				DGVinfoBANCO.DataSource = (ds.Tables(0).Copy)
+			End If
+		Finally
+			Cnx.Close()
+		End Try
 	End Sub
 
 	''' <summary>
@@ -148,10 +151,10 @@ Public Class FrmReporteCRED
 				Qry += " 	left outer join [CDX_LGCP_CORE_SRV136].[dbo].[CRE_TIPOS_CREDITO] TCRED ON PRO.NUMERO_TIPO_CREDITO = TCRED.NUMERO_TIPO_CREDITO"
 				Qry += " 	LEFT OUTER JOIN [CDX_LGCP_CORE_SRV136].[dbo].[CRE_REL_GRUPO_CREDITO] RELGPO on relgpo.NUMERO_CLIENTE = ctes.NUMERO_CLIENTE"
 				Qry += " 	LEFT OUTER JOIN [CDX_LGCP_CORE_SRV136].[dbo].[CTES_GRUPOS] CTEGPO on CTEGPO.NUMERO_GRUPO = RELGPO.NUMERO_CLIENTE_GRUPO"
-				' BETWEEN includes both ends, but the bounds carry no time, so the end bound is
-				' midnight. A FECHA_ALTA of 31/03 10:00 falls outside a range ending 31/03. The
-				' '/' in the format is the current culture's date separator.
-				Qry += " WHERE CTAS.FECHA_ALTA between '" & Format(DTPfechai.Value, "yyyy/MM/dd") & "' and '" & Format(DTPfechafin.Value, "yyyy/MM/dd") & "'"
+				' BETWEEN includes both ends and FECHA_ALTA is compared by its date alone, so a
+				' FECHA_ALTA of 31/03 10:00 falls inside a range ending 31/03. The '/' in the
+				' format is the current culture's date separator.
+				Qry += " WHERE CAST(CTAS.FECHA_ALTA AS DATE) between '" & Format(DTPfechai.Value, "yyyy/MM/dd") & "' and '" & Format(DTPfechafin.Value, "yyyy/MM/dd") & "'"
 
 			Case 2
                 Qry = " "
@@ -161,7 +164,7 @@ Public Class FrmReporteCRED
                 Qry += " 	NOMBRE_GRUPO,"
                 Qry += " 	CTES.NUMERO_CLIENTE NUM_CTE,"
                 Qry += " 	(SELECT CONCAT(DTOS.NOMBRE1,' ', DTOS.NOMBRE2,' ', DTOS.APELLIDO_PATERNO,' ', DTOS.APELLIDO_MATERNO) "
-                Qry += " 	FROM [CDX_LGCP_CORE_SRV136].[dbo].[CTES_DATOS_BASICOS] DTOS"
+                Qry += " 	FROM [CDX_LGCP_CORE_SRV144].[dbo].[CTES_DATOS_BASICOS] DTOS"
                 Qry += "   WHERE NUMERO_CLIENTE= CTEGPO.NUMERO_CLIENTE ) NOMBRE_CTE,"
                 Qry += " 	DTOS.FECHA_NACIMIENTO_CONSTITUCION Fecha_Nacimiento,"
                 Qry += " 	DTOS.RFC RFC,"
@@ -225,7 +228,7 @@ Public Class FrmReporteCRED
                 Qry += " 	left outer join [CDX_LGCP_CORE_SRV144].[dbo].[CRE_TIPOS_CREDITO] TCRED ON PRO.NUMERO_TIPO_CREDITO = TCRED.NUMERO_TIPO_CREDITO"
                 Qry += " 	LEFT OUTER JOIN [CDX_LGCP_CORE_SRV144].[dbo].[CRE_REL_GRUPO_CREDITO] RELGPO on relgpo.NUMERO_CLIENTE = ctes.NUMERO_CLIENTE"
                 Qry += " 	LEFT OUTER JOIN [CDX_LGCP_CORE_SRV144].[dbo].[CTES_GRUPOS] CTEGPO on CTEGPO.NUMERO_GRUPO = RELGPO.NUMERO_CLIENTE_GRUPO"
-                Qry += " WHERE CTAS.FECHA_ALTA between '" & Format(DTPfechai.Value, "yyyy/MM/dd") & "' and '" & Format(DTPfechafin.Value, "yyyy/MM/dd") & "'"
+                Qry += " WHERE CAST(CTAS.FECHA_ALTA AS DATE) between '" & Format(DTPfechai.Value, "yyyy/MM/dd") & "' and '" & Format(DTPfechafin.Value, "yyyy/MM/dd") & "'"
         End Select
 
     End Sub
@@ -458,9 +461,9 @@ Public Class FrmReporteCRED
 				Qry += "   FROM [CDX_LGCP_CORE_SRV136].[dbo].[V_COLOCACION_MENSUAL] AS A "
 				Qry += "   INNER JOIN  [CDX_LGCP_CORE_SRV136].[dbo].[V_CTES_DATOS_BASICOS] AS B ON A.NUMERO_CLIENTE = B.NUMERO_CLIENTE "
 				Qry += "   INNER JOIN [CDX_LGCP_CORE_SRV136].[dbo].[V_CTES_DOMICILIOS] AS C ON B.NUMERO_CLIENTE = C.NUMERO_CLIENTE"
-				' As in ConsulQry, the end date is midnight, so openings later on that day fall
-				' outside.
-				Qry += "   WHERE A.FECHA_APERTURA between '" & Format(DTPfechai.Value, "yyyy/MM/dd") & "' and '" & Format(DTPfechafin.Value, "yyyy/MM/dd") & "'"
+				' As in ConsulQry, the opening is compared by its date alone, so openings later
+				' on the end day fall inside.
+				Qry += "   WHERE CAST(A.FECHA_APERTURA AS DATE) between '" & Format(DTPfechai.Value, "yyyy/MM/dd") & "' and '" & Format(DTPfechafin.Value, "yyyy/MM/dd") & "'"
 			Case 2
                 Qry = " "
                 Qry += " SELECT NUMERO_CUENTA,"
@@ -514,7 +517,7 @@ Public Class FrmReporteCRED
                 Qry += "   FROM [CDX_LGCP_CORE_SRV144].[dbo].[V_COLOCACION_MENSUAL] AS A "
                 Qry += "   INNER JOIN  [CDX_LGCP_CORE_SRV144].[dbo].[V_CTES_DATOS_BASICOS] AS B ON A.NUMERO_CLIENTE = B.NUMERO_CLIENTE "
                 Qry += "   INNER JOIN [CDX_LGCP_CORE_SRV144].[dbo].[V_CTES_DOMICILIOS] AS C ON B.NUMERO_CLIENTE = C.NUMERO_CLIENTE"
-                Qry += "   WHERE A.FECHA_APERTURA between '" & Format(DTPfechai.Value, "yyyy/MM/dd") & "' and '" & Format(DTPfechafin.Value, "yyyy/MM/dd") & "'"
+                Qry += "   WHERE CAST(A.FECHA_APERTURA AS DATE) between '" & Format(DTPfechai.Value, "yyyy/MM/dd") & "' and '" & Format(DTPfechafin.Value, "yyyy/MM/dd") & "'"
         End Select
     End Sub
 
@@ -583,10 +586,11 @@ Public Class FrmReporteCRED
 						End If
 					Next
 					Dim Rows() As DataRow
-					' Both ends are inclusive. The bounds are built with "dd MMM yyyy" and carry
-					' no time, so a row dated later on the end day is left out. NomColumna is
-					' inserted unbracketed and must be a plain column name.
-					Rows = dataTableCAJA.Select(String.Format("#{0}#<=" & NomColumna & " AND #{1}#>=" & NomColumna, DTPfechai.Value.ToString("dd MMM yyyy"), DTPfechafin.Value.ToString("dd MMM yyyy")))
+					' The bounds are built with "dd MMM yyyy" in the invariant culture, the only
+					' one the expression parser reads, and carry no time. The start is inclusive
+					' and the end is the midnight after the end day, so that whole day is kept.
+					' NomColumna is inserted unbracketed and must be a plain column name.
+					Rows = dataTableCAJA.Select(String.Format("#{0}#<=" & NomColumna & " AND #{1}#>" & NomColumna, DTPfechai.Value.ToString("dd MMM yyyy", CultureInfo.InvariantCulture), DTPfechafin.Value.AddDays(1).ToString("dd MMM yyyy", CultureInfo.InvariantCulture)))
 					Dim tempDT As DataTable = dataTableCAJA.Clone
 					tempDT.Clear()
 					For Each Row As DataRow In Rows
@@ -596,7 +600,7 @@ Public Class FrmReporteCRED
 					' BANCO below.
 					DGVinfoCAJA.DataSource = tempDT.Copy
 					'
-					Rows = dataTableBANCO.Select(String.Format("#{0}#<=" & NomColumna & " AND #{1}#>=" & NomColumna, DTPfechai.Value.ToString("dd MMM yyyy"), DTPfechafin.Value.ToString("dd MMM yyyy")))
+					Rows = dataTableBANCO.Select(String.Format("#{0}#<=" & NomColumna & " AND #{1}#>" & NomColumna, DTPfechai.Value.ToString("dd MMM yyyy", CultureInfo.InvariantCulture), DTPfechafin.Value.AddDays(1).ToString("dd MMM yyyy", CultureInfo.InvariantCulture)))
 					tempDT = New DataTable
 					tempDT = dataTableBANCO.Clone
 					tempDT.Clear()

@@ -60,12 +60,12 @@ Module Ayuda
         Return Forms.FrmOpciones
     End Function
 
-    ''' <summary>Detalle de Pagos from the menu, searched from 1 February to 31 March 2026.</summary>
+    ''' <summary>Detalle de Pagos from the menu, searched from 1 February to 1 April 2026.</summary>
     Function BuscaDetalleDePagos() As FrmReporteCON
         Entrar().DetalleDePagosToolStripMenuItem.PerformClick()
         Dim pantalla As FrmReporteCON = Forms.FrmReporteCON
         pantalla.DTPfechai.Value = #2/1/2026#
-        pantalla.DTPfechafin.Value = #3/31/2026#
+        pantalla.DTPfechafin.Value = #4/1/2026#
         Assert.Null(Responde(Sub() Clic(pantalla.BtnBuscar)))
         Return pantalla
     End Function

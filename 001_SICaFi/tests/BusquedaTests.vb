@@ -6,18 +6,27 @@ Public Class BusquedaTests
         Me.servicio = servicio
     End Sub
 
-    <Fact>
-    Sub DetalleDePagosMuestraSoloLasFilasDelRango()
+    ''' <summary>Under a Spanish culture too, where April is "abr"; 1006 falls on the end day after
+    ''' midnight.</summary>
+    <Theory>
+    <InlineData("en-US")>
+    <InlineData("es-MX")>
+    Sub DetalleDePagosMuestraSoloLasFilasDelRango(cultura As String)
         EnUi(Sub()
+                 Thread.CurrentThread.CurrentCulture = New CultureInfo(cultura)
                  Dim pantalla As FrmReporteCON = BuscaDetalleDePagos()
                  Assert.Equal({"1002", "1004"}, Columna(pantalla.DGVinfoCAJA, "FOLIO_OPERACION"))
                  Assert.Equal({"1003", "1006"}, Columna(pantalla.DGVinfoBANCO, "FOLIO_OPERACION"))
              End Sub)
     End Sub
 
-    <Fact>
-    Sub CarteraMuestraSoloLasFilasDelRango()
+    ''' <summary>Under a Spanish culture too; 500300 opens on the end day after midnight.</summary>
+    <Theory>
+    <InlineData("en-US")>
+    <InlineData("es-MX")>
+    Sub CarteraMuestraSoloLasFilasDelRango(cultura As String)
         EnUi(Sub()
+                 Thread.CurrentThread.CurrentCulture = New CultureInfo(cultura)
                  Dim pantalla As FrmReporteCRED = BuscaCartera()
                  Assert.Equal({"500101"}, Columna(pantalla.DGVinfoCAJA, "NUMERO_CUENTA"))
                  Assert.Equal({"500200", "500300"}, Columna(pantalla.DGVinfoBANCO, "NUMERO_CUENTA"))
