@@ -24,8 +24,8 @@ Partial Class FrmOpciones
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FrmOpciones))
         Me.Menu = New System.Windows.Forms.MenuStrip()
-        Me.CAJASToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.MovimientosToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.RIESGOSToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ClientesTOPToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.DetalleTransaccionesToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.DetallePorCuentasToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.FichaDeProductoToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -33,11 +33,11 @@ Partial Class FrmOpciones
         Me.ProximasAmortizacionesToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.CRÉDITOToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.CARTERAToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ProductosToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ClientesToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.CreditosCanceladosToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.SaldosPorEjecutivoToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ColocaciónMensualToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.NubeToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.VencimientosToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.SaldosPorSucursalToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ClientesUnicosToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.FINANZASToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.DetalleDePagosToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.PagosTotalesToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -51,7 +51,7 @@ Partial Class FrmOpciones
         '
         Me.Menu.Font = New System.Drawing.Font("Segoe UI Semibold", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point)
         Me.Menu.GripStyle = System.Windows.Forms.ToolStripGripStyle.Visible
-        Me.Menu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CRÉDITOToolStripMenuItem, Me.FINANZASToolStripMenuItem, Me.CAJASToolStripMenuItem})
+        Me.Menu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CRÉDITOToolStripMenuItem, Me.FINANZASToolStripMenuItem, Me.RIESGOSToolStripMenuItem})
         Me.Menu.Location = New System.Drawing.Point(0, 0)
         Me.Menu.Name = "Menu"
         Me.Menu.RenderMode = System.Windows.Forms.ToolStripRenderMode.System
@@ -59,18 +59,18 @@ Partial Class FrmOpciones
         Me.Menu.TabIndex = 0
         Me.Menu.Text = "MenuStrip1"
         '
-        'CAJASToolStripMenuItem
+        'RIESGOSToolStripMenuItem
         '
-        Me.CAJASToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MovimientosToolStripMenuItem, Me.DetalleTransaccionesToolStripMenuItem, Me.DetallePorCuentasToolStripMenuItem, Me.FichaDeProductoToolStripMenuItem, Me.PermisosPorPerfilToolStripMenuItem, Me.ProximasAmortizacionesToolStripMenuItem})
-        Me.CAJASToolStripMenuItem.Name = "CAJASToolStripMenuItem"
-        Me.CAJASToolStripMenuItem.Size = New System.Drawing.Size(72, 21)
-        Me.CAJASToolStripMenuItem.Text = "RIESGOS"
+        Me.RIESGOSToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ClientesTOPToolStripMenuItem, Me.DetalleTransaccionesToolStripMenuItem, Me.DetallePorCuentasToolStripMenuItem, Me.FichaDeProductoToolStripMenuItem, Me.PermisosPorPerfilToolStripMenuItem, Me.ProximasAmortizacionesToolStripMenuItem})
+        Me.RIESGOSToolStripMenuItem.Name = "RIESGOSToolStripMenuItem"
+        Me.RIESGOSToolStripMenuItem.Size = New System.Drawing.Size(72, 21)
+        Me.RIESGOSToolStripMenuItem.Text = "RIESGOS"
         '
-        'MovimientosToolStripMenuItem
+        'ClientesTOPToolStripMenuItem
         '
-        Me.MovimientosToolStripMenuItem.Name = "MovimientosToolStripMenuItem"
-        Me.MovimientosToolStripMenuItem.Size = New System.Drawing.Size(216, 22)
-        Me.MovimientosToolStripMenuItem.Text = "Clientes TOP"
+        Me.ClientesTOPToolStripMenuItem.Name = "ClientesTOPToolStripMenuItem"
+        Me.ClientesTOPToolStripMenuItem.Size = New System.Drawing.Size(216, 22)
+        Me.ClientesTOPToolStripMenuItem.Text = "Clientes TOP"
         '
         'DetalleTransaccionesToolStripMenuItem
         '
@@ -104,7 +104,7 @@ Partial Class FrmOpciones
         '
         'CRÉDITOToolStripMenuItem
         '
-        Me.CRÉDITOToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CARTERAToolStripMenuItem, Me.ProductosToolStripMenuItem, Me.ClientesToolStripMenuItem, Me.ColocaciónMensualToolStripMenuItem, Me.NubeToolStripMenuItem, Me.VencimientosToolStripMenuItem})
+        Me.CRÉDITOToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CARTERAToolStripMenuItem, Me.CreditosCanceladosToolStripMenuItem, Me.SaldosPorEjecutivoToolStripMenuItem, Me.ColocaciónMensualToolStripMenuItem, Me.SaldosPorSucursalToolStripMenuItem, Me.ClientesUnicosToolStripMenuItem})
         Me.CRÉDITOToolStripMenuItem.Name = "CRÉDITOToolStripMenuItem"
         Me.CRÉDITOToolStripMenuItem.Size = New System.Drawing.Size(72, 21)
         Me.CRÉDITOToolStripMenuItem.Text = "CRÉDITO"
@@ -115,17 +115,17 @@ Partial Class FrmOpciones
         Me.CARTERAToolStripMenuItem.Size = New System.Drawing.Size(198, 22)
         Me.CARTERAToolStripMenuItem.Text = "Cartera"
         '
-        'ProductosToolStripMenuItem
+        'CreditosCanceladosToolStripMenuItem
         '
-        Me.ProductosToolStripMenuItem.Name = "ProductosToolStripMenuItem"
-        Me.ProductosToolStripMenuItem.Size = New System.Drawing.Size(198, 22)
-        Me.ProductosToolStripMenuItem.Text = "Creditos Cancelados"
+        Me.CreditosCanceladosToolStripMenuItem.Name = "CreditosCanceladosToolStripMenuItem"
+        Me.CreditosCanceladosToolStripMenuItem.Size = New System.Drawing.Size(198, 22)
+        Me.CreditosCanceladosToolStripMenuItem.Text = "Creditos Cancelados"
         '
-        'ClientesToolStripMenuItem
+        'SaldosPorEjecutivoToolStripMenuItem
         '
-        Me.ClientesToolStripMenuItem.Name = "ClientesToolStripMenuItem"
-        Me.ClientesToolStripMenuItem.Size = New System.Drawing.Size(198, 22)
-        Me.ClientesToolStripMenuItem.Text = "Saldos por Ejecutivo"
+        Me.SaldosPorEjecutivoToolStripMenuItem.Name = "SaldosPorEjecutivoToolStripMenuItem"
+        Me.SaldosPorEjecutivoToolStripMenuItem.Size = New System.Drawing.Size(198, 22)
+        Me.SaldosPorEjecutivoToolStripMenuItem.Text = "Saldos por Ejecutivo"
         '
         'ColocaciónMensualToolStripMenuItem
         '
@@ -133,17 +133,17 @@ Partial Class FrmOpciones
         Me.ColocaciónMensualToolStripMenuItem.Size = New System.Drawing.Size(198, 22)
         Me.ColocaciónMensualToolStripMenuItem.Text = "Colocación Mensual"
         '
-        'NubeToolStripMenuItem
+        'SaldosPorSucursalToolStripMenuItem
         '
-        Me.NubeToolStripMenuItem.Name = "NubeToolStripMenuItem"
-        Me.NubeToolStripMenuItem.Size = New System.Drawing.Size(198, 22)
-        Me.NubeToolStripMenuItem.Text = "Saldos por Sucursal"
+        Me.SaldosPorSucursalToolStripMenuItem.Name = "SaldosPorSucursalToolStripMenuItem"
+        Me.SaldosPorSucursalToolStripMenuItem.Size = New System.Drawing.Size(198, 22)
+        Me.SaldosPorSucursalToolStripMenuItem.Text = "Saldos por Sucursal"
         '
-        'VencimientosToolStripMenuItem
+        'ClientesUnicosToolStripMenuItem
         '
-        Me.VencimientosToolStripMenuItem.Name = "VencimientosToolStripMenuItem"
-        Me.VencimientosToolStripMenuItem.Size = New System.Drawing.Size(198, 22)
-        Me.VencimientosToolStripMenuItem.Text = "Clientes Unicos"
+        Me.ClientesUnicosToolStripMenuItem.Name = "ClientesUnicosToolStripMenuItem"
+        Me.ClientesUnicosToolStripMenuItem.Size = New System.Drawing.Size(198, 22)
+        Me.ClientesUnicosToolStripMenuItem.Text = "Clientes Unicos"
         '
         'FINANZASToolStripMenuItem
         '
@@ -203,23 +203,23 @@ Partial Class FrmOpciones
     End Sub
 
     Friend WithEvents Menu As MenuStrip
-    Friend WithEvents CAJASToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents RIESGOSToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents CRÉDITOToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents CARTERAToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents FINANZASToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents DetalleDePagosToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents PagosTotalesToolStripMenuItem As ToolStripMenuItem
-    Friend WithEvents MovimientosToolStripMenuItem As ToolStripMenuItem
-    Friend WithEvents ProductosToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ClientesTOPToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents CreditosCanceladosToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents PictureBox1 As PictureBox
-    Friend WithEvents ClientesToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents SaldosPorEjecutivoToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents ColocaciónMensualToolStripMenuItem As ToolStripMenuItem
-    Friend WithEvents NubeToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents SaldosPorSucursalToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents DetalleTransaccionesToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents DetallePorCuentasToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents FichaDeProductoToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents PermisosPorPerfilToolStripMenuItem As ToolStripMenuItem
-    Friend WithEvents VencimientosToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ClientesUnicosToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents TransferenciasToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents ProximasAmortizacionesToolStripMenuItem As ToolStripMenuItem
 End Class

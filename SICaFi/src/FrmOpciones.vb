@@ -47,7 +47,7 @@ Public Class FrmOpciones
         FrmReporteCRED.Show()
     End Sub
 
-    Private Sub ProductosToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ProductosToolStripMenuItem.Click
+    Private Sub CreditosCanceladosToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CreditosCanceladosToolStripMenuItem.Click
         TituloForm = "Reporte de Creditos Cancelados"
         FrmReporteCRED.LblTitulo.Text = TituloForm
         QReport = "CredCancelados"
@@ -55,7 +55,7 @@ Public Class FrmOpciones
         FrmReporteCRED.Show()
     End Sub
 
-    Private Sub ClientesToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ClientesToolStripMenuItem.Click
+    Private Sub SaldosPorEjecutivoToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SaldosPorEjecutivoToolStripMenuItem.Click
         TituloForm = "Reporte Saldos por Ejecutivo"
         FrmReporteCRED.LblTitulo.Text = TituloForm
         QReport = "SaldosEjecutivo"
@@ -71,7 +71,7 @@ Public Class FrmOpciones
         FrmReporteCRED.Show()
     End Sub
 
-    Private Sub NubeToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles NubeToolStripMenuItem.Click
+    Private Sub SaldosPorSucursalToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SaldosPorSucursalToolStripMenuItem.Click
         TituloForm = "Reporte Saldos por Sucursal"
         FrmReporteCRED.LblTitulo.Text = TituloForm
         QReport = "SaldoSuc"
@@ -79,7 +79,7 @@ Public Class FrmOpciones
         FrmReporteCRED.Show()
     End Sub
 
-    Private Sub VencimientosToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles VencimientosToolStripMenuItem.Click
+    Private Sub ClientesUnicosToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ClientesUnicosToolStripMenuItem.Click
         TituloForm = "Reporte Clientes Unicos"
         FrmReporteCRED.LblTitulo.Text = TituloForm
         QReport = "Ctesunicos"
@@ -91,7 +91,7 @@ Public Class FrmOpciones
     ''' This entry sits under the RIESGOS menu yet opens FrmReporteCRED, like the credit entries. A
     ''' risk click relabels the same screen a credit click uses.
     ''' </summary>
-    Private Sub MovimientosToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles MovimientosToolStripMenuItem.Click
+    Private Sub ClientesTOPToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ClientesTOPToolStripMenuItem.Click
         TituloForm = "Reporte Clientes TOP"
         FrmReporteCRED.LblTitulo.Text = TituloForm
         QReport = "CtesTOP"

@@ -73,7 +73,7 @@ Public Class BusquedaTests
 
     ''' <summary>Clientes TOP, an undated report, from the menu.</summary>
     Private Function BuscaClientesTop() As FrmReporteCRED
-        Entrar().MovimientosToolStripMenuItem.PerformClick()
+        Entrar().ClientesTOPToolStripMenuItem.PerformClick()
         Dim pantalla As FrmReporteCRED = Forms.FrmReporteCRED
         Assert.Null(Responde(AddressOf pantalla.BtnBuscar_.PerformClick))
         Return pantalla
