@@ -31,7 +31,7 @@ Partial Class FrmReporteCRED
 		Me.DGVinfoBANCO = New System.Windows.Forms.DataGridView()
 		Me.LblTitulo = New System.Windows.Forms.Label()
 		Me.GroupBox1 = New System.Windows.Forms.GroupBox()
-		Me.BtnBuscar_ = New System.Windows.Forms.Button()
+		Me.BtnBuscar = New System.Windows.Forms.Button()
 		Me.BtnExportar = New System.Windows.Forms.PictureBox()
 		Me.DTPfechafin = New System.Windows.Forms.DateTimePicker()
 		Me.lblFFinal = New System.Windows.Forms.Label()
@@ -122,7 +122,7 @@ Partial Class FrmReporteCRED
 		'GroupBox1
 		'
 		Me.GroupBox1.BackColor = System.Drawing.SystemColors.ControlLightLight
-		Me.GroupBox1.Controls.Add(Me.BtnBuscar_)
+		Me.GroupBox1.Controls.Add(Me.BtnBuscar)
 		Me.GroupBox1.Controls.Add(Me.BtnExportar)
 		Me.GroupBox1.Controls.Add(Me.DTPfechafin)
 		Me.GroupBox1.Controls.Add(Me.lblFFinal)
@@ -136,14 +136,14 @@ Partial Class FrmReporteCRED
 		Me.GroupBox1.TabStop = False
 		Me.GroupBox1.Text = "Parámetros"
 		'
-		'BtnBuscar_
+		'BtnBuscar
 		'
-		Me.BtnBuscar_.Location = New System.Drawing.Point(520, 43)
-		Me.BtnBuscar_.Name = "BtnBuscar_"
-		Me.BtnBuscar_.Size = New System.Drawing.Size(75, 23)
-		Me.BtnBuscar_.TabIndex = 7
-		Me.BtnBuscar_.Text = "Consultar"
-		Me.BtnBuscar_.UseVisualStyleBackColor = True
+		Me.BtnBuscar.Location = New System.Drawing.Point(520, 43)
+		Me.BtnBuscar.Name = "BtnBuscar"
+		Me.BtnBuscar.Size = New System.Drawing.Size(75, 23)
+		Me.BtnBuscar.TabIndex = 7
+		Me.BtnBuscar.Text = "Consultar"
+		Me.BtnBuscar.UseVisualStyleBackColor = True
 		'
 		'BtnExportar
 		'
@@ -226,5 +226,5 @@ Partial Class FrmReporteCRED
     Friend WithEvents lblFFinal As Label
     Friend WithEvents lblFInicial As Label
     Friend WithEvents DTPfechai As DateTimePicker
-    Friend WithEvents BtnBuscar_ As Button
+    Friend WithEvents BtnBuscar As Button
 End Class

@@ -391,7 +391,7 @@ Public Class FrmReporteCRED
 	''' Reports with a date filter go through path 1, which converts the date column and filters by
 	''' the pickers. All others load unfiltered through path 2.
 	''' </summary>
-	Private Sub BtnBuscar__Click(sender As Object, e As EventArgs) Handles BtnBuscar_.Click
+	Private Sub BtnBuscar_Click(sender As Object, e As EventArgs) Handles BtnBuscar.Click
 		If MuestroFiltro = True Then
 			Consultar(1)
 		Else

@@ -76,7 +76,7 @@ Module Ayuda
         Dim pantalla As FrmReporteCRED = Forms.FrmReporteCRED
         pantalla.DTPfechai.Value = #2/20/2026#
         pantalla.DTPfechafin.Value = #4/1/2026#
-        Assert.Null(Responde(AddressOf pantalla.BtnBuscar_.PerformClick))
+        Assert.Null(Responde(AddressOf pantalla.BtnBuscar.PerformClick))
         Return pantalla
     End Function
 

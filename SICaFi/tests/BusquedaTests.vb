@@ -49,7 +49,7 @@ Public Class BusquedaTests
                  Dim pantalla As FrmReporteCRED = BuscaClientesTop()
                  File.Move(archivo, archivo & ".bak")
                  Try
-                     Assert.Contains("404", Responde(AddressOf pantalla.BtnBuscar_.PerformClick))
+                     Assert.Contains("404", Responde(AddressOf pantalla.BtnBuscar.PerformClick))
                  Finally
                      File.Move(archivo & ".bak", archivo)
                  End Try
@@ -75,7 +75,7 @@ Public Class BusquedaTests
     Private Function BuscaClientesTop() As FrmReporteCRED
         Entrar().ClientesTOPToolStripMenuItem.PerformClick()
         Dim pantalla As FrmReporteCRED = Forms.FrmReporteCRED
-        Assert.Null(Responde(AddressOf pantalla.BtnBuscar_.PerformClick))
+        Assert.Null(Responde(AddressOf pantalla.BtnBuscar.PerformClick))
         Return pantalla
     End Function
 End Class
