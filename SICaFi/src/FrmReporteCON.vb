@@ -144,8 +144,8 @@ Public Class FrmReporteCON
 
     Public Sub Consulta(ByVal SqlQry As String, ByVal nAmbiente As Integer)
 
-        Dim cn As New SqlClient.SqlConnection
-        Dim Cmd As New SqlClient.SqlCommand
+        Dim cn As SqlClient.SqlConnection
+        Dim Cmd As SqlClient.SqlCommand
         ' Only 1 and 2 are handled. Any other value leaves Base and ambiente as the previous call
         ' set them.
         If nAmbiente = 1 Then
@@ -294,10 +294,9 @@ Public Class FrmReporteCON
                     Dim url As String = "http://reports.example/AB/result.php?nf=" & NomRep & "&num=10000&format=xml"
                     Dim request As WebRequest = WebRequest.Create(url)
                     Dim response As WebResponse = request.GetResponse()
-                    Dim dtcaja As DataTable = New DataTable()
-                    Dim dtbanco As DataTable = New DataTable()
+                    Dim dtcaja As DataTable
+                    Dim dtbanco As DataTable
                     Dim dsRepo As DataSet = New DataSet()
-                    Dim ReadRepo As StreamReader = New StreamReader(response.GetResponseStream)
                     Dim dataStream As Stream = response.GetResponseStream()
                     ' The first table inferred from the XML is taken as the report. A response
                     ' with no table makes Tables(0) throw, which the catch reports.
@@ -325,7 +324,7 @@ Public Class FrmReporteCON
                                     ' CDate parses with the current culture. A value it cannot
                                     ' read throws; the catch shows the message and both grids keep
                                     ' their previous data.
-                                    dr(c) = CDate((dsRepo.Tables(0).Rows(f)(c)))
+                                    dr(c) = CDate(dsRepo.Tables(0).Rows(f)(c))
                                 Else
                                     dr(c) = dsRepo.Tables(0).Rows(f)(c)
                                 End If
@@ -359,8 +358,7 @@ Public Class FrmReporteCON
                     DGVinfoCAJA.DataSource = dtCajaFil.Copy
 
                     Dim drBanco() As DataRow = dtbanco.Select(String.Format("#{0}#<=" & NomColumna & " AND #{1}#>" & NomColumna & "", DTPfechai.Value.ToString("dd MMM yyyy", CultureInfo.InvariantCulture), DTPfechafin.Value.AddDays(1).ToString("dd MMM yyyy", CultureInfo.InvariantCulture)))
-                    Dim dtBancoFil As DataTable = New DataTable
-                    dtBancoFil = dtbanco.Clone
+                    Dim dtBancoFil As DataTable = dtbanco.Clone
                     dtBancoFil.Clear()
                     For Each fila As DataRow In drBanco
                         dtBancoFil.ImportRow(fila)
@@ -372,10 +370,9 @@ Public Class FrmReporteCON
                     Dim url As String = "http://reports.example/AB/result.php?nf=" & NomRep & "&num=100000&format=xml"
                     Dim request As WebRequest = WebRequest.Create(url)
                     Dim response As WebResponse = request.GetResponse()
-                    Dim dtcaja As DataTable = New DataTable()
-                    Dim dtbanco As DataTable = New DataTable()
+                    Dim dtcaja As DataTable
+                    Dim dtbanco As DataTable
                     Dim dsRepo As DataSet = New DataSet()
-                    Dim ReadRepo As StreamReader = New StreamReader(response.GetResponseStream)
                     Dim dataStream As Stream = response.GetResponseStream()
                     dsRepo.ReadXml(dataStream)
                     response.Close()
@@ -515,7 +512,7 @@ Public Class FrmReporteCON
 
                 ' populate the row from datagrid to datatable
                 For dgvc As Integer = 0 To dr.Cells.Count - 1
-                    dtCaja.Rows(dtCaja.Rows.Count - 1)(dgvc) = CStr(dr.Cells(dgvc).Value.ToString())
+                    dtCaja.Rows(dtCaja.Rows.Count - 1)(dgvc) = dr.Cells(dgvc).Value.ToString()
                 Next
 
             Next
@@ -540,7 +537,7 @@ Public Class FrmReporteCON
 
                 ' populate the row from datagrid to datatable
                 For dgvc As Integer = 0 To dr.Cells.Count - 1
-                    dtBanco.Rows(dtBanco.Rows.Count - 1)(dgvc) = CStr(dr.Cells(dgvc).Value.ToString())
+                    dtBanco.Rows(dtBanco.Rows.Count - 1)(dgvc) = dr.Cells(dgvc).Value.ToString()
                 Next
 
             Next
@@ -560,13 +557,13 @@ Public Class FrmReporteCON
                 libro.Worksheets.Add(dtCaja, "CAJA")
                 libro.Worksheets.Add(dtBanco, "BANCO")
                 ' Guarda el libro
-                libro.SaveAs(RutaExportData & Convert.ToString(LblTitulo.Text & " " & Now.Day & "-" & Now.Month & "-" & Now.Year & ".xlsx"))
+                libro.SaveAs(RutaExportData & LblTitulo.Text & " " & Now.Day & "-" & Now.Month & "-" & Now.Year & ".xlsx")
             End Using
             If MsgBox("Se exporto correctamente, abrir el archivo?", vbYesNo) = vbYes Then
                 Dim oProceso As New Process
                 ' This must rebuild exactly the name passed to SaveAs, or the file opened is not
                 ' the one just written.
-                Dim oInicio As New ProcessStartInfo(RutaExportData & Convert.ToString(LblTitulo.Text & " " & Now.Day & "-" & Now.Month & "-" & Now.Year & ".xlsx"))
+                Dim oInicio As New ProcessStartInfo(RutaExportData & LblTitulo.Text & " " & Now.Day & "-" & Now.Month & "-" & Now.Year & ".xlsx")
                 ' On .NET 5 UseShellExecute defaults to False; it has to be True to open an .xlsx
                 ' with its associated program.
                 oInicio.UseShellExecute = True

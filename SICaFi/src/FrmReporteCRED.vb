@@ -36,8 +36,8 @@ Public Class FrmReporteCRED
 	''' one grid: 1 fills the CAJA grid, 2 fills the BANCO grid.
 	''' </summary>
 	Sub Consulta(SqlQry As String, nAmbiente As Integer)
-		Dim Cnx As New SqlConnection
-		Dim comand As New SqlCommand
+		Dim Cnx As SqlConnection
+		Dim comand As SqlCommand
 		' Any other nAmbiente leaves Base and ambiente as the previous call set them, because both
 		' are form fields.
 		If nAmbiente = 1 Then
@@ -535,12 +535,10 @@ Public Class FrmReporteCRED
 					Dim url As String = "http://reportes.example/AB/result.php?nf=" & NomRep & "&num=10000&format=xml" ' esto me va a retornar resultados en XML
 					Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(url)
 					Dim response As WebResponse = request.GetResponse
-					Dim dataTableCAJA As New DataTable
-					Dim dataTableBANCO As New DataTable
-					Dim sreader As StreamReader
+					Dim dataTableCAJA As DataTable
+					Dim dataTableBANCO As DataTable
 					Dim datastream As Stream
 					Dim ds As New DataSet
-					sreader = New StreamReader(response.GetResponseStream)
 					datastream = response.GetResponseStream
 					' Rejects any document carrying a DTD and resolves no external resources.
 					' ReadXml then infers the schema, and inferred columns are strings, hence the
@@ -601,7 +599,6 @@ Public Class FrmReporteCRED
 					DGVinfoCAJA.DataSource = tempDT.Copy
 					'
 					Rows = dataTableBANCO.Select(String.Format("#{0}#<=" & NomColumna & " AND #{1}#>" & NomColumna, DTPfechai.Value.ToString("dd MMM yyyy", CultureInfo.InvariantCulture), DTPfechafin.Value.AddDays(1).ToString("dd MMM yyyy", CultureInfo.InvariantCulture)))
-					tempDT = New DataTable
 					tempDT = dataTableBANCO.Clone
 					tempDT.Clear()
 					For Each Row As DataRow In Rows
@@ -614,12 +611,10 @@ Public Class FrmReporteCRED
 					Dim url As String = "http://reportes.example/AB/result.php?nf=" & NomRep & "&num=100000&format=xml" ' esto me va a retornar resultados en XML
 					Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(url)
 					Dim response As WebResponse = request.GetResponse
-					Dim dataTableCAJA As New DataTable
-					Dim dataTableBANCO As New DataTable
-					Dim sreader As StreamReader
+					Dim dataTableCAJA As DataTable
+					Dim dataTableBANCO As DataTable
 					Dim datastream As Stream
 					Dim ds As New DataSet
-					sreader = New StreamReader(response.GetResponseStream)
 					datastream = response.GetResponseStream
 					ds.ReadXml(XmlReader.Create(datastream, New XmlReaderSettings With {.DtdProcessing = DtdProcessing.Prohibit, .XmlResolver = Nothing}))
 					response.Close()
@@ -796,14 +791,14 @@ Public Class FrmReporteCRED
 				' The name uses the title plus unpadded day-month-year, e.g. "Reporte de Cartera
 				' 5-3-2024.xlsx". A second export of the same report on the same day targets the
 				' same path.
-				libro.SaveAs(FilePath & Convert.ToString(LblTitulo.Text & " " & Now.Day & "-" & Now.Month & "-" & Now.Year & ".xlsx"))
+				libro.SaveAs(FilePath & LblTitulo.Text & " " & Now.Day & "-" & Now.Month & "-" & Now.Year & ".xlsx")
 			End Using
 
 			If MsgBox("Se exporto correctamente, abrir el archivo?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
 				Dim xlsApp As Process = New Process()
 				' The path is rebuilt from Now and must equal the one saved above to open the
 				' right file.
-				Dim xlsAppInfo As ProcessStartInfo = New ProcessStartInfo(FilePath & Convert.ToString(LblTitulo.Text & " " & Now.Day & "-" & Now.Month & "-" & Now.Year & ".xlsx"))
+				Dim xlsAppInfo As ProcessStartInfo = New ProcessStartInfo(FilePath & LblTitulo.Text & " " & Now.Day & "-" & Now.Month & "-" & Now.Year & ".xlsx")
 				' UseShellExecute must be True for a .xlsx path to open in its associated program;
 				' under .NET 5 the default is False.
 				xlsAppInfo.UseShellExecute = True
